@@ -69,11 +69,10 @@ Partial Class MediaPlayer_Media_Setup
         Select Case e.CommandName
             Case "cmDelete"
                 Try
-                    Dim intMediaID As Integer = CInt(Result.DataKeys(Integer.Parse(e.CommandArgument.ToString())).Value.ToString())
+                    Dim intMediaID As Integer = CInt(Result.DataKeys(Integer.Parse(e.CommandArgument.ToString())).Value)
 
 
                     Dim strSQL As String
-                    Dim dt As New DataTable
                     ' Soft delete only. The row drops from the list because ViewReport filters
                     ' Deleted=0.
                     strSQL = "UPDATE mediaplayer SET deleted=1"
