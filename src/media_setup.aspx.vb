@@ -104,8 +104,8 @@ Partial Class MediaPlayer_Media_Setup
                 MediaFileName = CType(e.Row.Cells(0).FindControl("MediaFileName"), Label)
                 MediaShopLink = CType(e.Row.Cells(0).FindControl("MediaShopLink"), Label)
 
-                MediaShopLink.Text = "<a href=""#"" OnClick=""JavaScript: newWindow = window.open( '../MediaPlayer/Media_Shoplink.aspx?MediaID=" & DataBinder.Eval(e.Row.DataItem, "MediaID") & "', '', 'width=520,height=300,toolbar=0,location=0,directories=0,status=0,menuBar=0,scrollBars=1,resizable=0' ); newWindow.focus()"">กำหนดสาขา</a>"
-                MediaFileName.Text = "<a href=""#"" OnClick=""JavaScript: newWindow = window.open( '../MediaPlayer/Media_View.aspx?MediaID=" & DataBinder.Eval(e.Row.DataItem, "MediaID") & "', '', 'width=500,height=350,toolbar=0,location=0,directories=0,status=0,menuBar=0,scrollBars=1,resizable=0' ); newWindow.focus()"">" & System.Web.HttpUtility.HtmlEncode(Convert.ToString(DataBinder.Eval(e.Row.DataItem, "MediaFileName"))) & " </a>"
+                MediaShopLink.Text = "<a href=""#"" OnClick=""JavaScript: newWindow = window.open( '../MediaPlayer/Media_Shoplink.aspx?MediaID=" & MediaID & "', '', 'width=520,height=300,toolbar=0,location=0,directories=0,status=0,menuBar=0,scrollBars=1,resizable=0' ); newWindow.focus()"">กำหนดสาขา</a>"
+                MediaFileName.Text = "<a href=""#"" OnClick=""JavaScript: newWindow = window.open( '../MediaPlayer/Media_View.aspx?MediaID=" & MediaID & "', '', 'width=500,height=350,toolbar=0,location=0,directories=0,status=0,menuBar=0,scrollBars=1,resizable=0' ); newWindow.focus()"">" & System.Web.HttpUtility.HtmlEncode(Convert.ToString(DataBinder.Eval(e.Row.DataItem, "MediaFileName"))) & " </a>"
             End If
         End If
     End Sub
