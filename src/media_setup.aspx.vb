@@ -7,7 +7,7 @@ Partial Class MediaPlayer_Media_Setup
     Inherits System.Web.UI.Page
 
     Dim objDB As New POSMySQL.POSControl.CDBUtil
-    Dim objCnn As New MySql.Data.MySqlClient.MySqlConnection
+    Dim objCnn As New MySqlConnection
 
     ''' <summary>
     ''' Position of the next data row, written into each delete link and used in Result_RowCommand
